@@ -1,0 +1,241 @@
+Imports MySql.Data.MySqlClient
+Imports System.IO
+Imports System.Text.RegularExpressions
+
+Module Replicator
+
+    Private settings As New IntraSell_DLL.ClassSettings
+    Private lastSuccessfullSendPosition As Integer = 4
+    Private lastSuccessfullSendFile As String = ""
+
+
+    Public Function getLocalConnString() As String
+        Return "Server=localhost;Port=3306;User Id=root;password=YOUR_PASSWORD;Persist Security Info=True;Database=intrasell_daten_2;charset=utf8;"
+
+    End Function
+
+    Friend Function GetKundendatenbankName() As String
+        Return settings.Read("kundenname")
+    End Function
+
+    Friend Function GetKundendatenbankPassword() As String
+        ' For example, kundenname "abc" gives the password "abcxxx".
+        Return settings.Read("kundenname") & "xxx"
+    End Function
+
+    Friend Sub SetKundendatenbankName(kundenname As String)
+        settings.Write("kundenname", kundenname)
+
+    End Sub
+
+    Public Function GetTalsavikConnString() As String
+        Dim s As String = "Server=talsavik.net;Port=3307;User Id=root;password=YOUR_PASSWORD;Persist Security Info=True;Database=intrasell_daten_testkunde;charset=utf8;"
+        ' For example, kundenname "abc" gives the database intrasell_daten_abc.
+        Return s.Replace("intrasell_daten_testkunde", "intrasell_daten_" & GetKundendatenbankName())
+    End Function
+
+    Public Sub PrepareReplication()
+        IntraSell_DLL.ModuleLog.WriteLog("PrepareReplication")
+
+        MySQLUpgrade.FixMyINI()
+
+        PrepareReplicationFileAndRun()
+
+        ' Saves the current file and position before the slave is redirected.
+        WriteStatus()
+
+        SetSlavesMasterAndStart()
+
+
+    End Sub
+
+    Private Function PrepareReplicationFileAndRun()
+
+        Dim user As String = GetKundendatenbankName()
+        Dim password As String = GetKundendatenbankPassword()
+
+        Dim s As String = System.IO.File.ReadAllText("replicate_prepare.bat")
+        s = s.Replace("%USERNAME%", user)
+        s = s.Replace("%PASSWORD%", password)
+
+        System.IO.File.WriteAllText("replicate_prepare_.bat", s)
+
+        Dim i As Integer = Shell("replicate_prepare_.bat", AppWinStyle.NormalFocus, True)
+        Return i
+
+    End Function
+
+    Public Function RunReplication()
+
+        Dim masterPos As MasterPosition = GetCurrentMasterPosition()
+        ReadStatus()
+
+        If lastSuccessfullSendFile <> masterPos.File Then
+            ' A different log file means the stored offset no longer applies, so sending restarts
+            ' from the default 4.
+            lastSuccessfullSendPosition = 4
+        End If
+
+        ' If the position is equal or lower there is nothing new to send, so no batch runs.
+        If masterPos.Position > lastSuccessfullSendPosition Then
+
+            RunReplication(masterPos.File, lastSuccessfullSendPosition, CInt(masterPos.Position))
+            ' The status only moves forward after the batch has finished, because Shell waits for
+            ' it.
+            lastSuccessfullSendPosition = CInt(masterPos.Position)
+            lastSuccessfullSendFile = masterPos.File
+            WriteStatus()
+            Return True
+
+        Else
+            Return False
+
+        End If
+
+
+    End Function
+
+    Private Sub WriteStatus()
+        ' Stored as "file:position", for example "log.000002:1234". ReadStatus splits on ':', so a
+        ' file name containing ':' would not read back.
+        IO.File.WriteAllText("lastSuccessfullSendPosition.txt", lastSuccessfullSendFile & ":" & lastSuccessfullSendPosition)
+    End Sub
+
+    Public Function ReadStatus() As Integer
+
+        ' Without a status file the in-memory values stay as they are, initially "" and 4.
+        If IO.File.Exists("lastSuccessfullSendPosition.txt") Then
+            Dim s() = IO.File.ReadAllText("lastSuccessfullSendPosition.txt").Split(":")
+            lastSuccessfullSendFile = s(0)
+            lastSuccessfullSendPosition = CInt(s(1))
+        End If
+        Return lastSuccessfullSendPosition
+
+    End Function
+
+    Private Function RunReplication(filename As String, startPos As Integer, endPos As Integer)
+
+        Dim user As String = GetKundendatenbankName()
+        Dim password As String = GetKundendatenbankPassword()
+
+        Dim s As String = System.IO.File.ReadAllText("replicate.bat")
+        s = s.Replace("%USERNAME%", user)
+        s = s.Replace("%PASSWORD%", password)
+        s = s.Replace("%REPL_FILE%", filename)
+        ' The Integer is converted to its decimal text for String.Replace.
+        s = s.Replace("%REPL_POS_START%", startPos)
+        s = s.Replace("%REPL_POS_STOP%", endPos)
+
+        System.IO.File.WriteAllText("replicate_.bat", s)
+
+        Dim i As Integer = Shell("replicate_.bat", AppWinStyle.MinimizedFocus, True)
+        Return i
+    End Function
+
+    Public Function GetCurrentMasterPosition() As MasterPosition
+        Return GetCurrentMasterPosition(getLocalConnString)
+    End Function
+
+    Public Function GetCurrentMasterPosition(connString) As MasterPosition
+
+        Dim conn As New MySqlConnection
+        conn.ConnectionString = connString
+        conn.Open()
+        Dim mySqlCommand As New MySqlCommand("show master status")
+        mySqlCommand.Connection = conn
+        Dim rd As MySqlDataReader = mySqlCommand.ExecuteReader()
+        ' No row gives Nothing, and callers that read masterPos.File then throw.
+        If rd.Read() Then
+            Dim file As Object = rd(0)
+            Dim position As Object = rd(1)
+            conn.Close()
+            Return New MasterPosition() With
+                {
+                .File = file,
+                .Position = position
+                }
+        Else
+            conn.Close()
+            Return Nothing
+        End If
+
+    End Function
+
+    Private Function HidePassword(connString As String) As String
+        Dim builder As New MySqlConnectionStringBuilder(connString)
+        builder.Password = "***"
+        Return builder.ConnectionString
+    End Function
+
+
+    ''' <summary>
+    ''' Redirects the slave server to the current master so that the replication can proceed.
+    ''' 
+    ''' You may need to discard the current database in order to achieve proper replication afterwards.
+    ''' Empty the replication file on the master server before (otherwise database recreation will fail).
+    ''' </summary>
+    ''' <remarks></remarks>
+    Public Sub SetSlavesMasterAndStart()
+
+        ' Failures are only logged, so callers such as PrepareReplication carry on without knowing
+        ' the slave was not redirected.
+        Try
+
+            Dim talsavikConn As String = GetTalsavikConnString()
+            IntraSell_DLL.ModuleLog.WriteLog(HidePassword(talsavikConn))
+            Dim masterPos As MasterPosition = GetCurrentMasterPosition(talsavikConn)
+
+            Dim user As String = GetKundendatenbankName()
+            Dim password As String = GetKundendatenbankPassword()
+
+            Dim s As String = "
+STOP SLAVE; 
+
+CHANGE MASTER TO 
+ MASTER_HOST = 'talsavik.net',
+ MASTER_USER = 'testkunde',
+ MASTER_PASSWORD = 'testkundexxx',
+ MASTER_PORT = 3307,
+ MASTER_LOG_FILE = 'master_log_name',
+ MASTER_LOG_POS = master_log_pos;
+
+-- CHANGE REPLICATION FILTER REPLICATE_DO_DB = (`intrasell_daten_2`, `kassa`);
+
+-- CHANGE REPLICATION FILTER REPLICATE_REWRITE_DB = ((`intrasell_daten_testkunde`, `intrasell_daten_2`), (`kassa_testkunde`, `kassa`))
+
+START SLAVE;
+"
+            ' Runs before the password replacement, so it also turns 'testkundexxx' into the
+            ' escaped name plus "xxx", the same value GetKundendatenbankPassword builds.
+            ' Reordering these two lines would change what reaches MASTER_PASSWORD.
+            s = s.Replace("testkunde", MySqlHelper.EscapeString(If(user, "")))
+            s = s.Replace("testkundexxx", MySqlHelper.EscapeString(If(password, "")))
+            s = s.Replace("master_log_name", MySqlHelper.EscapeString(If(masterPos.File, "")))
+            ' Goes in unquoted because MASTER_LOG_POS takes a number.
+            s = s.Replace("master_log_pos", masterPos.Position)
+
+            ' The pattern skips backslash-escaped quotes left by EscapeString, so the whole
+            ' password is masked before logging.
+            IntraSell_DLL.ModuleLog.WriteLog(Regex.Replace(s, "MASTER_PASSWORD = '(?:[^'\\]|\\.)*'", "MASTER_PASSWORD = '***'"))
+
+            Dim conn As New MySqlConnection
+            conn.ConnectionString = getLocalConnString()
+            IntraSell_DLL.ModuleLog.WriteLog(HidePassword(conn.ConnectionString))
+            conn.Open()
+            Dim mySqlCommand As New MySqlCommand(s)
+            mySqlCommand.Connection = conn
+            Dim rd As Object = mySqlCommand.ExecuteScalar()
+            conn.Close()
+
+        Catch ex As Exception
+
+            IntraSell_DLL.ModuleLog.WriteLog(ex)
+
+        End Try
+
+    End Sub
+
+
+
+
+End Module

@@ -1,0 +1,1 @@
+mysqld --defaults-file=my.ini

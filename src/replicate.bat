@@ -1,0 +1,1 @@
+mysqlbinlog --read-from-remote-server --protocol=tcp -h localhost -P 3306 -u root -pYOUR_PASSWORD --start-position=%REPL_POS_START% --stop-position=%REPL_POS_STOP% --rewrite-db="intrasell_daten_2->intrasell_daten_%USERNAME%" %REPL_FILE% | mysql -h talsavik.net -P 3307 -u %USERNAME% -p%PASSWORD%

@@ -78,10 +78,9 @@ Public Class ServerTests
         End Using
         Assert.True(Directory.Exists(DataDir & "/mysql"))
 
+        ' Root logs in over TCP with the password of getLocalConnString.
         EnsureLocalServer()
-        Using conn As New MySqlConnection(getLocalConnString().Replace("Database=intrasell_daten_2;", ""))
-            conn.Open()
-        End Using
+        CreateTestTable()
     End Sub
 
     <Fact>

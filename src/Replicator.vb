@@ -19,8 +19,9 @@ Module Replicator
     End Function
 
     Friend Function GetKundendatenbankPassword() As String
-        ' For example, kundenname "abc" gives the password "abcxxx".
-        Return settings.Read("kundenname") & "xxx"
+        ' The setting "kundenpasswort" holds the customer's own password; without it, kundenname
+        ' "abc" gives the password "abcxxx".
+        Return If(settings.Read("kundenpasswort"), settings.Read("kundenname") & "xxx")
     End Function
 
     Friend Sub SetKundendatenbankName(kundenname As String)
@@ -39,9 +40,12 @@ Module Replicator
 
         MySQLUpgrade.FixMyINI()
 
-        PrepareReplicationFileAndRun()
+        If PrepareReplicationFileAndRun() <> 0 Then Throw New Exception("replicate_prepare_.bat failed")
 
-        ' Saves the current file and position before the slave is redirected.
+        ' Saves the log file that the export's --flush-logs started, from position 4, before the
+        ' slave is redirected.
+        lastSuccessfullSendFile = GetCurrentMasterPosition().File
+        lastSuccessfullSendPosition = 4
         WriteStatus()
 
         SetSlavesMasterAndStart()
@@ -69,19 +73,23 @@ Module Replicator
 
         Dim masterPos As MasterPosition = GetCurrentMasterPosition()
         ReadStatus()
+        Dim files As String = ""
 
         If lastSuccessfullSendFile <> masterPos.File Then
-            ' A different log file means the stored offset no longer applies, so sending restarts
-            ' from the default 4.
-            lastSuccessfullSendPosition = 4
+            ' A different log file: the rest of the stored file and the files after it are sent too.
+            ' Where the stored file is no longer listed, sending restarts from the default 4.
+            files = GetLogFiles(lastSuccessfullSendFile, masterPos.File)
+            If files = "" Then lastSuccessfullSendPosition = 4
         End If
+        If files = "" Then files = masterPos.File
 
-        ' If the position is equal or lower there is nothing new to send, so no batch runs.
-        If masterPos.Position > lastSuccessfullSendPosition Then
+        ' If the position in the same file is equal or lower there is nothing new to send, so no
+        ' batch runs.
+        If files <> masterPos.File OrElse masterPos.Position > lastSuccessfullSendPosition Then
 
-            RunReplication(masterPos.File, lastSuccessfullSendPosition, CInt(masterPos.Position))
+            If RunReplication(files, lastSuccessfullSendPosition, CInt(masterPos.Position)) <> 0 Then Throw New Exception("replicate_.bat failed")
             ' The status only moves forward after the batch has finished, because Shell waits for
-            ' it.
+            ' it, and only when Shell returns 0.
             lastSuccessfullSendPosition = CInt(masterPos.Position)
             lastSuccessfullSendFile = masterPos.File
             WriteStatus()
@@ -138,27 +146,43 @@ Module Replicator
 
     Public Function GetCurrentMasterPosition(connString) As MasterPosition
 
-        Dim conn As New MySqlConnection
-        conn.ConnectionString = connString
-        conn.Open()
-        Dim mySqlCommand As New MySqlCommand("show master status")
-        mySqlCommand.Connection = conn
-        Dim rd As MySqlDataReader = mySqlCommand.ExecuteReader()
-        ' No row gives Nothing, and callers that read masterPos.File then throw.
-        If rd.Read() Then
-            Dim file As Object = rd(0)
-            Dim position As Object = rd(1)
-            conn.Close()
-            Return New MasterPosition() With
-                {
-                .File = file,
-                .Position = position
-                }
-        Else
-            conn.Close()
-            Return Nothing
-        End If
+        Using conn As New MySqlConnection
+            conn.ConnectionString = connString
+            conn.Open()
+            Dim mySqlCommand As New MySqlCommand("show master status")
+            mySqlCommand.Connection = conn
+            Dim rd As MySqlDataReader = mySqlCommand.ExecuteReader()
+            ' No row gives Nothing, and callers that read masterPos.File then throw.
+            If rd.Read() Then
+                Dim file As Object = rd(0)
+                Dim position As Object = rd(1)
+                conn.Close()
+                Return New MasterPosition() With
+                    {
+                    .File = file,
+                    .Position = position
+                    }
+            Else
+                conn.Close()
+                Return Nothing
+            End If
+        End Using
 
+    End Function
+
+    ' The local binary log files from first to last, as "show binary logs" lists them, separated
+    ' by spaces; "" where first is no longer listed.
+    Private Function GetLogFiles(first As String, last As String) As String
+        Dim files As String = ""
+        Using conn As New MySqlConnection(getLocalConnString())
+            conn.Open()
+            Dim rd As MySqlDataReader = New MySqlCommand("show binary logs", conn).ExecuteReader()
+            While rd.Read()
+                If rd(0) = first OrElse files <> "" Then files &= rd(0) & " "
+                If rd(0) = last Then Exit While
+            End While
+        End Using
+        Return files.Trim()
     End Function
 
     Private Function HidePassword(connString As String) As String
@@ -177,8 +201,8 @@ Module Replicator
     ''' <remarks></remarks>
     Public Sub SetSlavesMasterAndStart()
 
-        ' Failures are only logged, so callers such as PrepareReplication carry on without knowing
-        ' the slave was not redirected.
+        ' Failures are logged and passed on, so callers such as PrepareReplication know the slave
+        ' was not redirected.
         Try
 
             Dim talsavikConn As String = GetTalsavikConnString()
@@ -205,11 +229,10 @@ CHANGE MASTER TO
 
 START SLAVE;
 "
-            ' Runs before the password replacement, so it also turns 'testkundexxx' into the
-            ' escaped name plus "xxx", the same value GetKundendatenbankPassword builds.
-            ' Reordering these two lines would change what reaches MASTER_PASSWORD.
-            s = s.Replace("testkunde", MySqlHelper.EscapeString(If(user, "")))
+            ' The password goes first: replacing the name first would also turn 'testkundexxx'
+            ' into the name plus "xxx", whatever GetKundendatenbankPassword gives.
             s = s.Replace("testkundexxx", MySqlHelper.EscapeString(If(password, "")))
+            s = s.Replace("testkunde", MySqlHelper.EscapeString(If(user, "")))
             s = s.Replace("master_log_name", MySqlHelper.EscapeString(If(masterPos.File, "")))
             ' Goes in unquoted because MASTER_LOG_POS takes a number.
             s = s.Replace("master_log_pos", masterPos.Position)
@@ -218,18 +241,20 @@ START SLAVE;
             ' password is masked before logging.
             IntraSell_DLL.ModuleLog.WriteLog(Regex.Replace(s, "MASTER_PASSWORD = '(?:[^'\\]|\\.)*'", "MASTER_PASSWORD = '***'"))
 
-            Dim conn As New MySqlConnection
-            conn.ConnectionString = getLocalConnString()
-            IntraSell_DLL.ModuleLog.WriteLog(HidePassword(conn.ConnectionString))
-            conn.Open()
-            Dim mySqlCommand As New MySqlCommand(s)
-            mySqlCommand.Connection = conn
-            Dim rd As Object = mySqlCommand.ExecuteScalar()
-            conn.Close()
+            Using conn As New MySqlConnection
+                conn.ConnectionString = getLocalConnString()
+                IntraSell_DLL.ModuleLog.WriteLog(HidePassword(conn.ConnectionString))
+                conn.Open()
+                Dim mySqlCommand As New MySqlCommand(s)
+                mySqlCommand.Connection = conn
+                Dim rd As Object = mySqlCommand.ExecuteScalar()
+                conn.Close()
+            End Using
 
         Catch ex As Exception
 
             IntraSell_DLL.ModuleLog.WriteLog(ex)
+            Throw
 
         End Try
 

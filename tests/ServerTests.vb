@@ -131,7 +131,7 @@ Public Class ServerTests
         End Using
 
         Assert.True(TalsavikRows("prepare") > 0)
-        Assert.True(File.Exists("lastSuccessfullSendPosition.txt"))
+        Assert.Equal(GetCurrentMasterPosition().File & ":4", File.ReadAllText("lastSuccessfullSendPosition.txt"))
         Using conn As New MySqlConnection(getLocalConnString())
             conn.Open()
             Using rd = New MySqlCommand("SHOW SLAVE STATUS", conn).ExecuteReader()
@@ -140,6 +140,24 @@ Public Class ServerTests
                 Assert.Equal("testkunde", rd("Master_User"))
             End Using
         End Using
+
+        ' A customer with an own password in the setting: the export and the replica use it.
+        Using conn As New MySqlConnection(New MySqlConnectionStringBuilder(GetTalsavikConnString()) With {.Database = ""}.ConnectionString)
+            conn.Open()
+            Dim cmd As New MySqlCommand("CREATE DATABASE IF NOT EXISTS intrasell_daten_kunde2; CREATE OR REPLACE USER kunde2 IDENTIFIED BY @password; GRANT ALL ON intrasell_daten_kunde2.* TO kunde2", conn)
+            cmd.Parameters.AddWithValue("@password", "geheim")
+            cmd.ExecuteNonQuery()
+        End Using
+        SetKundendatenbankName("kunde2")
+        Call New ClassSettings().Write("kundenpasswort", "geheim")
+        Try
+            WriteRow("own password")
+            PrepareReplication()
+            Assert.True(TalsavikRows("own password") > 0)
+            Assert.Contains("geheim", File.ReadAllLines(DataDir & "/master.info"))
+        Finally
+            File.Delete("IntraSell.settings")
+        End Try
     End Sub
 
     <Fact>
@@ -158,7 +176,22 @@ Public Class ServerTests
             form.ButtonRunReplication.PerformClick()
             Assert.False(File.Exists("replicate_.bat"))
             Assert.Equal(pos.File & ":" & pos.Position, File.ReadAllText("lastSuccessfullSendPosition.txt"))
+
+            ' The restarted server writes a new log file; the rest of the old one is pushed too.
+            WriteRow("before restart")
+            StopLocalServer()
+            EnsureLocalServer()
+            form.ButtonRunReplication.PerformClick()
+            Assert.Equal(1L, TalsavikRows("before restart"))
         End Using
+
+        ' A push that talsavik.net refuses moves the status on only when a later one succeeds.
+        WriteRow("refused")
+        SetKundendatenbankName("unbekannt")
+        Assert.ThrowsAny(Of Exception)(Function() RunReplication())
+        SetKundendatenbankName("testkunde")
+        RunReplication()
+        Assert.Equal(1L, TalsavikRows("refused"))
     End Sub
 
     <Fact>

@@ -73,15 +73,14 @@ Module Replicator
 
         Dim masterPos As MasterPosition = GetCurrentMasterPosition()
         ReadStatus()
-        Dim files As String = ""
+        Dim files As String = masterPos.File
 
         If lastSuccessfullSendFile <> masterPos.File Then
             ' A different log file: the rest of the stored file and the files after it are sent too.
             ' Where the stored file is no longer listed, sending restarts from the default 4.
             files = GetLogFiles(lastSuccessfullSendFile, masterPos.File)
-            If files = "" Then lastSuccessfullSendPosition = 4
+            If files = masterPos.File Then lastSuccessfullSendPosition = 4
         End If
-        If files = "" Then files = masterPos.File
 
         ' If the position in the same file is equal or lower there is nothing new to send, so no
         ' batch runs.
@@ -171,7 +170,7 @@ Module Replicator
     End Function
 
     ' The local binary log files from first to last, as "show binary logs" lists them, separated
-    ' by spaces; "" where first is no longer listed.
+    ' by spaces; only last where first is no longer listed.
     Private Function GetLogFiles(first As String, last As String) As String
         Dim files As String = ""
         Using conn As New MySqlConnection(getLocalConnString())
@@ -182,7 +181,7 @@ Module Replicator
                 If rd(0) = last Then Exit While
             End While
         End Using
-        Return files.Trim()
+        Return If(files = "", last, files.Trim())
     End Function
 
     Private Function HidePassword(connString As String) As String

@@ -38,7 +38,7 @@ Public Class PushReplication
     End Sub
 
 
-    Private Sub Button2_Click(sender As Object, e As EventArgs) Handles ButtonRunReplication.Click
+    Private Sub ButtonRunReplication_Click(sender As Object, e As EventArgs) Handles ButtonRunReplication.Click
         Try
             WriteLog("RunReplication")
             RunReplication()
@@ -84,7 +84,7 @@ Public Class PushReplication
         End Try
     End Sub
 
-    Private Sub Button1_Click(sender As Object, e As EventArgs) Handles btnStart.Click
+    Private Sub btnStart_Click(sender As Object, e As EventArgs) Handles btnStart.Click
         Try
             LogEvent("MySql Start")
             Cursor.Current = Cursors.WaitCursor
@@ -107,9 +107,8 @@ Public Class PushReplication
                 LabelStatus.ForeColor = Color.Red
 
             Else
-                Dim res = RunReplication()
                 ' A False result is shown as waiting for changes, not as an error.
-                If (res) Then
+                If RunReplication() Then
                     Dim pos = GetCurrentMasterPosition()
                     LabelStatus.Text = "Pos " + pos.Position
                     LabelStatus.ForeColor = Color.Green

@@ -64,8 +64,7 @@ Module Replicator
 
         System.IO.File.WriteAllText("replicate_prepare_.bat", s)
 
-        Dim i As Integer = Shell("replicate_prepare_.bat", AppWinStyle.NormalFocus, True)
-        Return i
+        Return Shell("replicate_prepare_.bat", AppWinStyle.NormalFocus, True)
 
     End Function
 
@@ -135,8 +134,7 @@ Module Replicator
 
         System.IO.File.WriteAllText("replicate_.bat", s)
 
-        Dim i As Integer = Shell("replicate_.bat", AppWinStyle.MinimizedFocus, True)
-        Return i
+        Return Shell("replicate_.bat", AppWinStyle.MinimizedFocus, True)
     End Function
 
     Public Function GetCurrentMasterPosition() As MasterPosition
@@ -153,16 +151,12 @@ Module Replicator
             Dim rd As MySqlDataReader = mySqlCommand.ExecuteReader()
             ' No row gives Nothing, and callers that read masterPos.File then throw.
             If rd.Read() Then
-                Dim file As Object = rd(0)
-                Dim position As Object = rd(1)
-                conn.Close()
                 Return New MasterPosition() With
                     {
-                    .File = file,
-                    .Position = position
+                    .File = rd(0),
+                    .Position = rd(1)
                     }
             Else
-                conn.Close()
                 Return Nothing
             End If
         End Using
@@ -246,8 +240,7 @@ START SLAVE;
                 conn.Open()
                 Dim mySqlCommand As New MySqlCommand(s)
                 mySqlCommand.Connection = conn
-                Dim rd As Object = mySqlCommand.ExecuteScalar()
-                conn.Close()
+                mySqlCommand.ExecuteScalar()
             End Using
 
         Catch ex As Exception

@@ -1,4 +1,4 @@
-' Jobs 3 to 8 against the local server on 3306, brought up by the program's own Install and Start,
+' Against the local server on 3306, brought up by the program's own Install and Start,
 ' and the talsavik.net stand-in on 3307 (stubs/talsavik/start.sh).
 Public Class ServerTests
 
